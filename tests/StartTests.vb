@@ -1,0 +1,34 @@
+Imports System.Reflection
+
+''' <summary>The main window as Sub Main opens it, and the calls a user's clicks make.</summary>
+Public Module Ui
+
+    ''' <summary>A new main window, shown, so that Form1_Load has read tms_config.xml.</summary>
+    Public Function OpenMain() As frmMain
+        Dim f As New frmMain
+        f.Show()
+        Return f
+    End Function
+
+    ''' <summary>Runs a handler of the form as its control's event would.</summary>
+    Public Sub Raise(f As Form, handler As String)
+        f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+    End Sub
+
+End Module
+
+Public Class StartTests
+
+    <Fact>
+    Public Sub MainWindowListsCorridorsWithTwoOrMoreStationsAndPlotsEveryStation()
+        Using f = OpenMain()
+            Assert.Equal({"I-35W, NB", "I-94, EB"}, f.lstCorridors.Items.Cast(Of String)())
+            Assert.Equal("All Stations", f.TChart1.Series(0).Title)
+            Assert.Equal(7, f.TChart1.Series(0).Count)
+            Assert.Equal(4974828.032, f.TChart1.Series(0).YValues(3), 3)
+            Assert.Same(f.TChart1, f.Commander1.Chart)
+            Assert.True(f.rdoRTMC.Checked)
+        End Using
+    End Sub
+
+End Class

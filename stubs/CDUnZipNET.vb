@@ -49,10 +49,11 @@ Public Class CDUnZipNET
     Public Property zi_oSize As Long
 
     Private lastAction As DUZACTION
-    ' The archive stays open between actions while its path and time stamp stay the same.
+    ' The archive stays open between actions while its path, time stamp and size stay the same.
     Private archive As ZipArchive
     Private archivePath As String
     Private archiveStamp As Date
+    Private archiveSize As Long
 
     Public Property ActionDZ As DUZACTION
         Get
@@ -96,13 +97,15 @@ Public Class CDUnZipNET
     End Property
 
     Private Function OpenArchive() As ZipArchive
-        Dim stamp = File.GetLastWriteTimeUtc(ZIPFile)
-        If archive Is Nothing OrElse archivePath <> ZIPFile OrElse archiveStamp <> stamp Then
+        Dim info As New FileInfo(ZIPFile)
+        If archive Is Nothing OrElse archivePath <> ZIPFile OrElse archiveStamp <> info.LastWriteTimeUtc OrElse archiveSize <> info.Length Then
             If archive IsNot Nothing Then archive.Dispose()
             archive = Nothing
-            archive = New ZipArchive(File.OpenRead(ZIPFile), ZipArchiveMode.Read)
+            ' Shared, so that the file can still be replaced while it is open here.
+            archive = New ZipArchive(New FileStream(ZIPFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite Or FileShare.Delete), ZipArchiveMode.Read)
             archivePath = ZIPFile
-            archiveStamp = stamp
+            archiveStamp = info.LastWriteTimeUtc
+            archiveSize = info.Length
         End If
         Return archive
     End Function

@@ -379,18 +379,18 @@ Public Class frmMain
         computeTraveltime()
     End Sub
 
-    Private Sub computeTraveltime()
+    Private Function computeTraveltime() As Boolean
         Dim qStart, k, tStart, detT As Integer, detData(,) As Single, detData1(,) As Single, tmpS As Single, errMsg As String
         Dim tLst() As Integer, c1 As Integer, occT As Integer, speed2() As Single
         Dim occData1() As Single, corridor As String, stationDet() As String, detC As Integer
 
         If unzip1.zipFilename = "" Then
             MessageBox.Show("You must browse and load a *.traffic file first.", "Usage Error")
-            Exit Sub
+            Exit Function
         End If
         If lstCorridors.SelectedIndex = -1 Then
             MessageBox.Show("You must select a corridor, origin, and destination.", "Usage Error")
-            Exit Sub
+            Exit Function
         End If
 
         corridor = lstCorridors.SelectedItem
@@ -465,7 +465,7 @@ Public Class frmMain
                     Case 1 : gSpdMat1min(qStart, tStart) = tmpS
                     Case 0 : gSpdMat1min(qStart, tStart) = tmpS / 2
                     Case Else
-                        gSpdMat1min(qStart, tStart) = detData(pubUtility.ModCir(qStart - 1, gStaCount), tStart)
+                        gSpdMat1min(qStart, tStart) = detData(pubUtility.ModCir(qStart - 1, gStaCount), tStart * 2)
                 End Select
             Next
         Next
@@ -495,7 +495,8 @@ Public Class frmMain
         Else
             Call LinearAlgorithm()
         End If
-    End Sub
+        Return True
+    End Function
 
     Private Sub LinearAlgorithm()
         Dim sT As Single, discretT As Integer, maxT As Integer, D_K As Single, i_K As Single, qStart, tStart, qTime, m As Integer
@@ -653,11 +654,10 @@ Public Class frmMain
         ' The button is disabled while computing, because the DoEvents calls inside could
         ' otherwise let a second click start another run.
         btnReadTT.Enabled = False
-        computeTraveltime()
+        If Not computeTraveltime() Then btnReadTT.Enabled = True : Exit Sub
         Call loadTTmatrix()
         ' If the stored station count differs from the listed stations, the run ends after
-        ' re-enabling the button. This happens, for example, with a matrix left from another
-        ' corridor when computeTraveltime exits early.
+        ' re-enabling the button, as it does when computeTraveltime stops at one of its messages.
         If gStaCount <> lstOrigin.Items.Count Then btnReadTT.Enabled = True : Exit Sub
 
         OrigStation = lstOrigin.SelectedIndex

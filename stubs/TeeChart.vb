@@ -166,13 +166,13 @@ Namespace Steema.TeeChart
             Next
             If xMin > xMax Then Return
             Dim label = Function(v As Double) If(dates, Date.FromOADate(v).ToString("HH:mm"), v.ToString("0.###"))
-            g.DrawString(label(xMin), Font, Brushes.Black, plot.Left, plot.Bottom + 3)
-            g.DrawString(label(xMax), Font, Brushes.Black, plot.Right - 40, plot.Bottom + 3)
+            g.DrawString(label(xMin), Font, Brushes.Black, CSng(plot.Left + Fraction(xMin, xMin, xMax) * plot.Width - 20), plot.Bottom + 3)
+            If xMax > xMin Then g.DrawString(label(xMax), Font, Brushes.Black, CSng(plot.Left + 0.95 * plot.Width - 20), plot.Bottom + 3)
             For a = 0 To 1
                 If yMin(a) > yMax(a) Then Continue For
                 Dim x = If(a = 0, 5, plot.Right + 5)
-                g.DrawString(yMax(a).ToString("0.###"), Font, Brushes.Black, x, plot.Top)
-                g.DrawString(yMin(a).ToString("0.###"), Font, Brushes.Black, x, plot.Bottom - 14)
+                g.DrawString(yMin(a).ToString("0.###"), Font, Brushes.Black, x, CSng(plot.Bottom - Fraction(yMin(a), yMin(a), yMax(a)) * plot.Height - 7))
+                If yMax(a) > yMin(a) Then g.DrawString(yMax(a).ToString("0.###"), Font, Brushes.Black, x, CSng(plot.Top + 0.05 * plot.Height - 7))
             Next
 
             Dim legendX = plot.Left
@@ -199,9 +199,9 @@ Namespace Steema.TeeChart
             Next
         End Sub
 
-        ''' <summary>Where v lies between lo and hi, from 0 to 1; the middle when they are equal.</summary>
+        ''' <summary>Where v lies between lo and hi, from 0.05 to 0.95; the middle when they are equal.</summary>
         Private Shared Function Fraction(v As Double, lo As Double, hi As Double) As Double
-            Return If(hi > lo, (v - lo) / (hi - lo), 0.5)
+            Return If(hi > lo, 0.05 + 0.9 * (v - lo) / (hi - lo), 0.5)
         End Function
     End Class
 

@@ -386,11 +386,11 @@ Public Class frmMain
 
         If unzip1.zipFilename = "" Then
             MessageBox.Show("You must browse and load a *.traffic file first.", "Usage Error")
-            Exit Function
+            Return False
         End If
         If lstCorridors.SelectedIndex = -1 Then
             MessageBox.Show("You must select a corridor, origin, and destination.", "Usage Error")
-            Exit Function
+            Return False
         End If
 
         corridor = lstCorridors.SelectedItem

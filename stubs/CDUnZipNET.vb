@@ -48,19 +48,14 @@ Public Class CDUnZipNET
     Public Property zi_cSize As Long
     Public Property zi_oSize As Long
 
-    Private lastAction As DUZACTION
     ' The archive stays open between actions while its path, time stamp and size stay the same.
     Private archive As ZipArchive
     Private archivePath As String
     Private archiveStamp As Date
     Private archiveSize As Long
 
-    Public Property ActionDZ As DUZACTION
-        Get
-            Return lastAction
-        End Get
+    Public WriteOnly Property ActionDZ As DUZACTION
         Set(value As DUZACTION)
-            lastAction = value
             ErrorCode = 0
             Try
                 Dim entries = OpenArchive().Entries

@@ -1,14 +1,6 @@
 ''' <summary>The corridor and travel-time jobs, run from the main window with the shipped tms_config.xml.</summary>
 Public Class CorridorTests
 
-    ''' <summary>The main window with the corridor I-35W, NB (stations S1 to S4, one mile apart) clicked.</summary>
-    Private Shared Function OpenI35W() As frmMain
-        Dim f = OpenMain()
-        f.lstCorridors.SelectedIndex = 0
-        Raise(f, "lstCorridors_Click")
-        Return f
-    End Function
-
     <Fact>
     Public Sub ClickingACorridorListsItsStationsWithMilePointsAndPlotsThem()
         Using f = OpenI35W()

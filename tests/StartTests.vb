@@ -10,6 +10,14 @@ Public Module Ui
         Return f
     End Function
 
+    ''' <summary>The main window with the corridor I-35W, NB (stations S1 to S4, one mile apart) clicked.</summary>
+    Public Function OpenI35W() As frmMain
+        Dim f = OpenMain()
+        f.lstCorridors.SelectedIndex = 0
+        Raise(f, "lstCorridors_Click")
+        Return f
+    End Function
+
     ''' <summary>Runs a handler of the form as its control's event would.</summary>
     Public Sub Raise(f As Form, handler As String)
         f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})

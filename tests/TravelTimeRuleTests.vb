@@ -57,9 +57,7 @@ Public Class TravelTimeRuleTests
         late(4000) = 2 : late(4001) = 28 : late(4002) = 2 : late(4003) = 28
         Load("jams", "101.v30", Vol(5), "101.c30", late, "102.v30", Vol(5), "102.c30", Occ(90),
              "301.v30", Vol(5), "301.c30", early, "401.v30", Vol(5), "401.c30", Occ(90))
-        Using f = OpenMain()
-            f.lstCorridors.SelectedIndex = 0
-            Raise(f, "lstCorridors_Click")
+        Using f = OpenI35W()
             f.lstOrigin.SelectedIndex = origin
             f.lstDest.SelectedIndex = destination
             Raise(f, "btnReadTT_Click")

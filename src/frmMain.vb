@@ -48,11 +48,10 @@ Public Class frmMain
             MessageBox.Show("You must browse and load a *.traffic file first.")
             Exit Sub
         End If
-        If txtDetID.text = "" Then
+        If Not IsNumeric(txtDetID.text) Then
             MessageBox.Show("Please enter the detector number!!!")
             Exit Sub
         End If
-        ' CInt throws on non-numeric detector text.
         Call unzip1.getDetData(CInt(txtDetID.text), discharge, occupancy)
         If discharge Is Nothing Then
             MessageBox.Show("The detector data does not exist.")
@@ -88,7 +87,7 @@ Public Class frmMain
             MessageBox.Show("You must browse and load a *.traffic file first.")
             Exit Sub
         End If
-        If txtDetID.text = "" Then
+        If Not IsNumeric(txtDetID.text) Then
             MessageBox.Show("Please enter the detector number!!!")
             Exit Sub
         End If
@@ -117,7 +116,7 @@ Public Class frmMain
             MessageBox.Show("You must browse and load a *.traffic file first.")
             Exit Sub
         End If
-        If txtDetID.text = "" Then
+        If Not IsNumeric(txtDetID.text) Then
             MessageBox.Show("Please enter the detector number!!!")
             Exit Sub
         End If
@@ -240,6 +239,7 @@ Public Class frmMain
         Dim s3 As String, sa As String, SearchString As String, xmlNodeK As XmlNodeList
         Dim staN, k, i As Integer, mp, ee, nn, eb, nb As Double, ele As XmlElement, e1 As Exception
 
+        If lstCorridors.SelectedIndex = -1 Then Exit Sub
         TChart1.Series(1).Clear()
         txtOutput.Text = ""
         i = lstCorridors.SelectedIndex
@@ -320,6 +320,7 @@ Public Class frmMain
         TChart1.Series(1).Clear()
         startP = lstOrigin.SelectedIndex
         EndP = lstDest.SelectedIndex
+        If startP = -1 Or EndP = -1 Then Exit Sub
         ' Equal indexes are allowed and plot a single station.
         If EndP < startP Then
             MessageBox.Show("The destination mile point must be greater than that of the selected Origin !!!", "Selection Error")
@@ -340,7 +341,7 @@ Public Class frmMain
             MessageBox.Show("You must browse and load a *.traffic file first.")
             Exit Sub
         End If
-        If txtDetID.text = "" Then
+        If Not IsNumeric(txtDetID.text) Then
             MessageBox.Show("Please enter the detector number!!!")
             Exit Sub
         End If
@@ -558,7 +559,7 @@ Public Class frmMain
 
     Private Sub TMCAlgorithm()
         Dim qStart, tStart As Integer, k As Single, D_K, d_remain, t_remian, iK, _ttime, i_K As Single, i As Integer
-        Dim tTimeMat(,) As Single = New Single(gStaCount - 1, tiMax) {}
+        Dim tTimeMat(,) As Single = New Single(gStaCount - 1, tiMax - 1) {}
 
         For qStart = 0 To gStaCount - 2
             D_K = CSng(mileP(qStart + 1)) - CSng(mileP(qStart))
@@ -658,7 +659,7 @@ Public Class frmMain
         Call loadTTmatrix()
         ' If the stored station count differs from the listed stations, the run ends after
         ' re-enabling the button, as it does when computeTraveltime stops at one of its messages.
-        If gStaCount <> lstOrigin.Items.Count Then btnReadTT.Enabled = True : Exit Sub
+        If gTTMatrix.GetLength(0) <> lstOrigin.Items.Count Then btnReadTT.Enabled = True : Exit Sub
 
         OrigStation = lstOrigin.SelectedIndex
         destStation = lstDest.SelectedIndex
@@ -672,10 +673,9 @@ Public Class frmMain
         ' is read at the minute the trip reaches it: floor(elapsed seconds / 60) + start, wrapped
         ' at 1440. Example: start 1439 with 90 s elapsed reads minute (1 + 1439) Mod 1440 = 0.
         For startTime = 0 To 1439
-            qqFT(startTime) = gTTMatrix(OrigStation, startTime)
+            If destStation > OrigStation Then qqFT(startTime) = gTTMatrix(OrigStation, startTime)
             ' Row destStation - 1 ends at the destination, so it is the last one added. When
-            ' origin equals destination this loop is skipped, and only the origin's outgoing link
-            ' is counted.
+            ' origin equals destination no link is counted, and the travel time is 0.
             For j = OrigStation + 1 To destStation - 1
                 tmp1 = (Floor(qqFT(startTime) / 60) + startTime) Mod 1440
                 qqFT(startTime) = qqFT(startTime) + gTTMatrix(j, tmp1)
@@ -726,23 +726,25 @@ Public Class frmMain
     End Sub
 
     Private Sub loadTTmatrix()
-        Dim i As Integer
+        Dim i, staCount As Integer
 
         i = FreeFile()
         FileOpen(i, Application.StartupPath & "\ttMatrix.bin", OpenMode.Binary, OpenAccess.Read)
-        FileGet(i, gStaCount)
+        FileGet(i, staCount)
         ' The matrix is read as 1440 columns.
-        ReDim gTTMatrix(gStaCount - 1, 1440 - 1)
+        ReDim gTTMatrix(staCount - 1, 1440 - 1)
         FileGet(i, gTTMatrix)
         FileClose(i)
     End Sub
 
     Private Sub lstOrigin_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstOrigin.DoubleClick
+        If lstOrigin.SelectedIndex = -1 Then Exit Sub
         txtOutput.text = String.Format("Station = {0}, {1}, detectors = {2}", lstOrigin.SelectedItem, _
         staLabel(lstOrigin.SelectedIndex), detList(lstOrigin.SelectedIndex)) & vbCrLf
     End Sub
 
     Private Sub lstDest_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstDest.DoubleClick
+        If lstDest.SelectedIndex = -1 Then Exit Sub
         txtOutput.text = String.Format("Station = {0}, {1}, detectors = {2}", lstDest.SelectedItem, _
         staLabel(lstDest.SelectedIndex), detList(lstDest.SelectedIndex)) & vbCrLf
     End Sub

@@ -38,8 +38,8 @@ Module pubUtility
                     qi(i) = -2 'the occ is over 10%
                 End If
             End If
-            ' Missing intervals add -1, so gaps lower the day total.
-            todayVolCount += vol(i)
+            ' Missing intervals (-1) add nothing to the day total.
+            If vol(i) > 0 Then todayVolCount += vol(i)
         Next i
         If todayVolCount < 5 Then 'too small sample size of day
             For i = 0 To 2879

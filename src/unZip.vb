@@ -228,6 +228,8 @@ Public Class unZip
 
             retVal = .ErrorCode
         End With
+        ' A missing entry or a failed decompression gives Nothing, not an empty text.
+        If retVal <> 0 Then Return Nothing
         Return Trim(StrUnzipped)
     End Function
 

@@ -3,6 +3,13 @@ Public Class CorridorTests
 
     <Fact>
     Public Sub ClickingACorridorListsItsStationsWithMilePointsAndPlotsThem()
+        Using f = OpenMain()
+            ' Clicks in the empty space of the lists, with nothing selected, change nothing.
+            For Each handler In {"lstCorridors_Click", "lstOrigin_Click", "lstDest_DoubleClick"}
+                Raise(f, handler)
+            Next
+            Assert.Equal(0, f.lstOrigin.Items.Count)
+        End Using
         Using f = OpenI35W()
             Dim stations = {"S1, mp=0.000mi", "S2, mp=1.000mi", "S3, mp=2.000mi", "S4, mp=3.000mi"}
             Assert.Equal(stations, f.lstOrigin.Items.Cast(Of String)())
@@ -63,6 +70,10 @@ Public Class CorridorTests
                 Assert.Equal(1440, g.TChart1.Series(0).Count)
                 Assert.All(g.TChart1.Series(0).YValues, Sub(y) Assert.Equal(minutes, y, 0.001))
             End Using
+            Assert.True(f.btnReadTT.Enabled)
+            unzip1.zipFilename = ""
+            Assert.Equal("You must browse and load a *.traffic file first.", Message(f, "btnReadTT_Click"))
+            Assert.Empty(Application.OpenForms.OfType(Of frmLineGraph)())
             Assert.True(f.btnReadTT.Enabled)
         End Using
         Assert.True(IO.File.Exists(Path.Combine(Application.StartupPath, "ttMatrix.bin")))

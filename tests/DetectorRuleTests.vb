@@ -44,6 +44,13 @@ Public Class DetectorRuleTests
         vol(100) = 4 : occ(100) = 5
         Speed30sec(vol, occ, 55, spd)
         Assert.All(spd, Sub(s) Assert.Equal(55, s))
+        ' 300 vehicles in the first 100 intervals, the rest missing: the gaps take nothing away,
+        ' and the missing early intervals get the free-flow speed.
+        For i = 0 To 2879
+            vol(i) = If(i < 100, 3, -1) : occ(i) = 8
+        Next
+        Speed30sec(vol, occ, 55, spd)
+        Assert.Equal(59.8352, spd(200), 0.01)
     End Sub
 
     <Fact>

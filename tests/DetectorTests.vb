@@ -29,6 +29,10 @@ Public Class DetectorTests
         Assert.Equal("hh:mm:ss,  vol,  occ(%)", rows(0))
         Assert.Equal("00:00:30: 10,  30.0000", rows(1))
         Assert.Equal("00:00:00: 10,  30.0000", rows(2880))
+        Using f = OpenMain()
+            f.txtDetID.Text = "abc"
+            Assert.Equal("Please enter the detector number!!!", Message(f, "btnGetDetData_Click"))
+        End Using
     End Sub
 
     <Fact>

@@ -18,6 +18,22 @@ Public Module Ui
         Return f
     End Function
 
+    ''' <summary>Runs a handler that shows a message box, clicks the box away and returns its message.</summary>
+    Public Function Message(f As Form, handler As String) As String
+        Dim shown As String = Nothing
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(w) w.GetType().Name = "MessageBoxForm")
+                                   If box Is Nothing Then Return
+                                   shown = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
+                                   box.Close()
+                               End Sub
+            t.Start()
+            Raise(f, handler)
+        End Using
+        Return shown
+    End Function
+
     ''' <summary>Runs a handler of the form as its control's event would.</summary>
     Public Sub Raise(f As Form, handler As String)
         f.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})

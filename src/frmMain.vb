@@ -201,7 +201,7 @@ Public Class frmMain
 
 
     Public Sub plotCorridor(ByVal Index As Integer, ByVal basemap As Boolean)
-        Dim s3 As String, sa As String, mp As Integer
+        Dim s3 As String, sa As String
         Dim SearchString As String, xmlNodeK As XmlNodeList
         Dim staN, k As Integer, e1 As Exception, ele As XmlElement
         Dim es, ns As Double
@@ -218,7 +218,6 @@ Public Class frmMain
         End Try
 
         staN = xmlNodeK.Count
-        mp = 0
         For k = 0 To staN - 1
             ele = xmlNodeK(k)
             If ele.GetAttribute("station_id") <> "" Then
@@ -237,7 +236,7 @@ Public Class frmMain
 
     Private Sub lstCorridors_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstCorridors.Click
         Dim s3 As String, sa As String, SearchString As String, xmlNodeK As XmlNodeList
-        Dim staN, k, i As Integer, mp, ee, nn, eb, nb As Double, ele As XmlElement, e1 As Exception
+        Dim staN, k, i As Integer, ee, nn, eb, nb As Double, ele As XmlElement, e1 As Exception
 
         If lstCorridors.SelectedIndex = -1 Then Exit Sub
         TChart1.Series(1).Clear()
@@ -268,7 +267,6 @@ Public Class frmMain
         ReDim staLabel(gStaCount - 1)
         ReDim gpsXY(gStaCount - 1)
 
-        mp = 0
         lstOrigin.Items.Clear()
         lstDest.Items.Clear()
         gStaCount = 0
@@ -597,7 +595,6 @@ Public Class frmMain
 
     Public Function TMCAlgStartIndex(ByVal startIndex As Integer) As Single
         Dim q, t As Integer, k As Single, D_K, d_remain, t_remian, iK, _ttime, i_K As Single
-        Dim tTimeMat(,) As Single = New Single(gStaCount - 1, tiMax) {}
         t = startIndex
         t_remian = 0
         ' Unlike TMCAlgorithm, t_remian is not reset per link. Elapsed time therefore carries
@@ -785,7 +782,6 @@ Public Class frmMain
 
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Dim myp As New Process
         ' If starting the PDF throws, the HTML help is tried instead. A failure there is not
         ' caught.
         Try

@@ -22,7 +22,6 @@ Module pubUtility
         Dim tempocc As Single
         Dim const57 As Single
         Dim qi() As Single
-        Dim temp57 As Single
         ReDim spd30sec(2879)
         ReDim qi(2879)
         Dim todayVolCount As Integer = 0
@@ -218,7 +217,7 @@ Module pubUtility
     End Function
 
     Public Function imputeSpeedMatrix() As Integer
-        Dim mSta, i, j, tempCount, sta2BImputed As Integer
+        Dim mSta, i, j, tempCount As Integer
         Dim sta2BImputedArray As New ArrayList
         Dim gData As New ArrayList
         For i = 0 To gStaCount - 1

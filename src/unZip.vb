@@ -35,11 +35,9 @@ Public Class unZip
 
     Public Sub buildDetTable()
         Dim i As Integer
-        Dim i2 As Integer
         Dim savefile As String
         Dim tempFID As Integer
         Dim countArray() As String
-        Dim hashNumArray() As Integer
         ' The cache is named after the archive's base name only, so archives with the same name in
         ' different folders share one .hash file.
         savefile = Application.StartupPath & "\" & Path.GetFileNameWithoutExtension(mzipFilename) & ".hash"
@@ -60,7 +58,6 @@ Public Class unZip
             duz1.ActionDZ = CDUnZipNET.DUZACTION.dzaReturnCount
             Fcount = duz1.ReturnCount
             ReDim countArray(Fcount - 1)
-            ReDim hashNumArray(Fcount - 1)
             DetList = New Hashtable(Fcount + 100)  'increase the default hash table by 100 to prevent collision
 
             With duz1
@@ -258,7 +255,6 @@ Public Class unZip
 
     Public Sub saveZipInfo()
         Dim i As Integer
-        Dim ZipInfo As String
         Dim TotalCount As Integer
         Dim tempS() As String
         Dim zipInfoFile As StreamWriter

@@ -231,7 +231,6 @@ Public Class unZip
     End Function
 
     Public Sub duzE_UnZipMemToMemCallback(ByVal lAction As CDUnZipNET.MEMTOMEMACTION, ByRef lpMemBuf() As Byte, ByRef pdwSize As UInt32, ByVal dwTotalReadL As UInt32, ByVal dwTotalReadH As UInt32, ByVal dwTotalWrittenL As UInt32, ByVal dwTotalWrittenH As UInt32, ByRef plRet As CDUnZipNET.MEMTOMEMRESPONSE)
-        Dim pdwSizeStr As String
         Dim i As Integer
         Dim StrTmp As String = ""
 
@@ -242,10 +241,8 @@ Public Class unZip
                 ' The buffer may hold more bytes than were written, so only the first pdwSize
                 ' characters are kept.
                 StrTmp = System.Text.Encoding.ASCII.GetString(lpMemBuf)
-                pdwSizeStr = pdwSize.ToString()
-                ' The UInt32 size becomes an Integer through its text form. A size above
-                ' Int32.MaxValue makes Parse throw.
-                i = Int32.Parse(pdwSizeStr)
+                ' A size above Int32.MaxValue makes CInt throw.
+                i = CInt(pdwSize)
                 StrUnzipped = StrUnzipped & StrTmp.Substring(0, i)
                 plRet = CDUnZipNET.MEMTOMEMRESPONSE.m2mrDataAccepted
             Case Else  'should never reach here

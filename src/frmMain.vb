@@ -80,7 +80,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnScatterGraph_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScatterGraph.Click
-        Dim discharge() As Integer, occupancy() As Single, occMax() As Single, dischargeAvg() As Integer
+        Dim discharge() As Integer, occupancy() As Single, occ1min() As Single, vol1min() As Integer
         Dim i As Integer, f As frmGraph1
 
         If unzip1.zipFilename = "" Then
@@ -97,20 +97,20 @@ Public Class frmMain
             Exit Sub
         End If
 
-        Call pubUtility.convTraffic1min(discharge, occupancy, dischargeAvg, occMax)
+        Call pubUtility.convTraffic1min(discharge, occupancy, vol1min, occ1min)
         f = New frmGraph1
         f.TChart1.Header.Text = "ID=" & txtDetID.text & ": " & " 1min vol/occ data"
         f.TChart1.Axes.Left.Title.Text = "Count"
         f.TChart1.Axes.Bottom.Title.Text = "Occupancy (Percent)"
         ' 1440 one-minute values cover the day.
         For i = 0 To 1439
-            f.TChart1.Series(0).Add(occMax(i), dischargeAvg(i))
+            f.TChart1.Series(0).Add(occ1min(i), vol1min(i))
         Next
         f.Show()
     End Sub
 
-    Private Sub BtnLinG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLineG.Click
-        Dim discharge() As Integer, occupancy() As Single, occMax() As Single, dischargeAvg() As Integer
+    Private Sub btnLineG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLineG.Click
+        Dim discharge() As Integer, occupancy() As Single, occ1min() As Single, vol1min() As Integer
         Dim i As Integer, f As frmLineGraph, timing As DateTime
         If unzip1.zipFilename = "" Then
             MessageBox.Show("You must browse and load a *.traffic file first.")
@@ -126,7 +126,7 @@ Public Class frmMain
             Exit Sub
         End If
 
-        Call pubUtility.convTraffic1min(discharge, occupancy, dischargeAvg, occMax)
+        Call pubUtility.convTraffic1min(discharge, occupancy, vol1min, occ1min)
         f = New frmLineGraph
         f.TChart1.Header.Text = "ID=" & txtDetID.text & ": " & " 1min vol/occ data"
         f.TChart1.Series(0).Title = "vol"
@@ -135,15 +135,15 @@ Public Class frmMain
         f.TChart1.Axes.Right.Title.Text = "Percent"
         timing = DateTime.Parse("00:00")
         For i = 0 To 1439
-            f.TChart1.Series(0).Add(timing, dischargeAvg(i))
-            f.TChart1.Series(1).Add(timing, occMax(i))
+            f.TChart1.Series(0).Add(timing, vol1min(i))
+            f.TChart1.Series(1).Add(timing, occ1min(i))
             timing = timing.AddSeconds(60)
         Next
         f.Show()
 
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim i, j, k As Integer, corTmp() As String, corStr As String, staN As Integer
         Dim xmlNode As XmlNodeList, SearchString, s1, s2 As String, e1 As Exception
         rdoRTMC.Checked = True
@@ -556,33 +556,33 @@ Public Class frmMain
     End Sub
 
     Private Sub TMCAlgorithm()
-        Dim qStart, tStart As Integer, k As Single, D_K, d_remain, t_remian, iK, _ttime, i_K As Single, i As Integer
+        Dim qStart, tStart As Integer, k As Single, D_K, d_remain, t_remain, iK, _ttime, i_K As Single, i As Integer
         Dim tTimeMat(,) As Single = New Single(gStaCount - 1, tiMax - 1) {}
 
         For qStart = 0 To gStaCount - 2
             D_K = CSng(mileP(qStart + 1)) - CSng(mileP(qStart))
             For tStart = 0 To tiMax - 1
-                ' For each link and start minute, d_remain counts miles covered and t_remian
+                ' For each link and start minute, d_remain counts miles covered and t_remain
                 ' counts seconds spent. Both restart at zero.
-                _ttime = 0 : d_remain = 0 : t_remian = 0
+                _ttime = 0 : d_remain = 0 : t_remain = 0
                 While distRemain(D_K, d_remain) <> -1
-                    iK = chooseSpeed(qStart, tStart, d_remain, t_remian)
+                    iK = chooseSpeed(qStart, tStart, d_remain, t_remain)
                     k = distRemain(D_K, d_remain)
-                    i_K = timeRemain(t_remian)
+                    i_K = timeRemain(t_remain)
                     _ttime = k * 3600 / iK
                     ' If covering the rest at iK would take longer than i_K seconds, only i_K
                     ' seconds and the iK*(i_K/3600) miles driven in that time are added, so the
                     ' next pass can pick a new speed. Otherwise the remaining k miles are
                     ' finished.
                     If _ttime > i_K Then
-                        t_remian = t_remian + i_K
+                        t_remain = t_remain + i_K
                         d_remain = d_remain + iK * (i_K / 3600)
                     Else
-                        t_remian = t_remian + _ttime
+                        t_remain = t_remain + _ttime
                         d_remain = d_remain + k
                     End If
                 End While
-                tTimeMat(qStart, tStart) = t_remian
+                tTimeMat(qStart, tStart) = t_remain
             Next
         Next
         i = FreeFile()
@@ -594,30 +594,30 @@ Public Class frmMain
 
 
     Public Function TMCAlgStartIndex(ByVal startIndex As Integer) As Single
-        Dim q, t As Integer, k As Single, D_K, d_remain, t_remian, iK, _ttime, i_K As Single
+        Dim q, t As Integer, k As Single, D_K, d_remain, t_remain, iK, _ttime, i_K As Single
         t = startIndex
-        t_remian = 0
-        ' Unlike TMCAlgorithm, t_remian is not reset per link. Elapsed time therefore carries
+        t_remain = 0
+        ' Unlike TMCAlgorithm, t_remain is not reset per link. Elapsed time therefore carries
         ' along the corridor, and later links read later minutes. The result spans every link from
         ' the first station to the last.
         For q = 0 To gStaCount - 2
             D_K = CSng(mileP(q + 1) - mileP(q))
             _ttime = 0 : d_remain = 0
             While distRemain(D_K, d_remain) <> -1
-                iK = chooseSpeed(q, t, d_remain, t_remian)
+                iK = chooseSpeed(q, t, d_remain, t_remain)
                 k = distRemain(D_K, d_remain)
-                i_K = timeRemain(t_remian)
+                i_K = timeRemain(t_remain)
                 _ttime = k * 3600 / iK
                 If _ttime > i_K Then
-                    t_remian = t_remian + i_K
+                    t_remain = t_remain + i_K
                     d_remain = d_remain + iK * (i_K / 3600)
                 Else
-                    t_remian = t_remian + _ttime
+                    t_remain = t_remain + _ttime
                     d_remain = d_remain + k
                 End If
             End While
         Next
-        TMCAlgStartIndex = t_remian
+        TMCAlgStartIndex = t_remain
     End Function
     Public Function chooseSpeed(ByVal staIndex As Integer, ByVal timeIndex As Integer, _
         ByVal currentTdist As Single, ByVal currentTTime As Single) As Single
@@ -646,7 +646,7 @@ Public Class frmMain
     Private Sub btnReadTT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadTT.Click
         Dim j, OrigStation, destStation, startTime As Integer, timing As DateTime
         Dim f As frmLineGraph, outStr1 As String
-        Dim qqFT(1439) As Single, MyStreamWriter As StreamWriter, myProcess As Process
+        Dim travelTime(1439) As Single, MyStreamWriter As StreamWriter, myProcess As Process
         Dim tmp As DateTime, tmp1 As Integer
 
         ' The button is disabled while computing, because the DoEvents calls inside could
@@ -670,19 +670,19 @@ Public Class frmMain
         ' is read at the minute the trip reaches it: floor(elapsed seconds / 60) + start, wrapped
         ' at 1440. Example: start 1439 with 90 s elapsed reads minute (1 + 1439) Mod 1440 = 0.
         For startTime = 0 To 1439
-            If destStation > OrigStation Then qqFT(startTime) = gTTMatrix(OrigStation, startTime)
+            If destStation > OrigStation Then travelTime(startTime) = gTTMatrix(OrigStation, startTime)
             ' Row destStation - 1 ends at the destination, so it is the last one added. When
             ' origin equals destination no link is counted, and the travel time is 0.
             For j = OrigStation + 1 To destStation - 1
-                tmp1 = (Floor(qqFT(startTime) / 60) + startTime) Mod 1440
-                qqFT(startTime) = qqFT(startTime) + gTTMatrix(j, tmp1)
+                tmp1 = (Floor(travelTime(startTime) / 60) + startTime) Mod 1440
+                travelTime(startTime) = travelTime(startTime) + gTTMatrix(j, tmp1)
             Next
         Next
 
         tmp = DateTime.Parse("00:00")
         For startTime = 0 To 1439
             outStr1 = outStr1 & Format(tmp, "HH:mm:ss") & _
-            String.Format(", {0:F2}", qqFT(startTime) / 60) & vbCrLf 'minuts
+            String.Format(", {0:F2}", travelTime(startTime) / 60) & vbCrLf 'minuts
             tmp = tmp.AddMinutes(1)
         Next
         Application.DoEvents()
@@ -703,7 +703,7 @@ Public Class frmMain
         PointsT.Title = "TTT"
         PointsT.Color = Color.Blue
         For startTime = 0 To 1439
-            f.TChart1.Series(0).Add(timing, qqFT(startTime) / 60)
+            f.TChart1.Series(0).Add(timing, travelTime(startTime) / 60)
             timing = timing.AddSeconds(60)
         Next
         f.Show()
@@ -759,10 +759,10 @@ Public Class frmMain
     End Sub
 
     Private Sub btnTTUsingSpeedMat_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim qqFT(1439) As Single, t As DateTime, i As Integer
+        Dim travelTime(1439) As Single, t As DateTime, i As Integer
         Dim f As frmLineGraph, PointsT As Steema.TeeChart.Styles.Line
         For i = 0 To 1439
-            qqFT(i) = TMCAlgStartIndex(i)
+            travelTime(i) = TMCAlgStartIndex(i)
         Next
         f = New frmLineGraph
         f.Text = "RTMC Algorithm: Total Travel Time per Start Time"
@@ -774,7 +774,7 @@ Public Class frmMain
         PointsT.Title = "TTT"
         PointsT.Color = Color.Blue
         For i = 0 To 1439
-            f.TChart1.Series(0).Add(t, qqFT(i) / 60)
+            f.TChart1.Series(0).Add(t, travelTime(i) / 60)
             t = t.AddSeconds(60)
         Next
         f.Show()

@@ -49,7 +49,7 @@ Public Class DetectorTests
     <Fact>
     Public Sub LineGraphPlotsVolumeAndOccupancyPerMinute()
         LoadTwoDetectors()
-        Using f = OpenMain(), g = ShowGraph(Of frmLineGraph)(f, "BtnLinG_Click")
+        Using f = OpenMain(), g = ShowGraph(Of frmLineGraph)(f, "btnLineG_Click")
             Assert.Equal(1440, g.TChart1.Series(0).Count)
             Assert.Equal(1440, g.TChart1.Series(1).Count)
             Assert.Equal(10, g.TChart1.Series(0).YValues(0))

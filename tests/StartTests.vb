@@ -3,7 +3,7 @@ Imports System.Reflection
 ''' <summary>The main window as Sub Main opens it, and the calls a user's clicks make.</summary>
 Public Module Ui
 
-    ''' <summary>A new main window, shown, so that Form1_Load has read tms_config.xml.</summary>
+    ''' <summary>A new main window, shown, so that frmMain_Load has read tms_config.xml.</summary>
     Public Function OpenMain() As frmMain
         Dim f As New frmMain
         f.Show()

@@ -674,7 +674,7 @@ Public Class frmMain
             ' Row destStation - 1 ends at the destination, so it is the last one added. When
             ' origin equals destination no link is counted, and the travel time is 0.
             For j = OrigStation + 1 To destStation - 1
-                tmp1 = (Floor(travelTime(startTime) / 60) + startTime) Mod 1440
+                tmp1 = (Floor(travelTime(startTime) / 60) + startTime) Mod tiMax
                 travelTime(startTime) = travelTime(startTime) + gTTMatrix(j, tmp1)
             Next
         Next
@@ -682,7 +682,7 @@ Public Class frmMain
         tmp = DateTime.Parse("00:00")
         For startTime = 0 To 1439
             outStr1 = outStr1 & Format(tmp, "HH:mm:ss") & _
-            String.Format(", {0:F2}", travelTime(startTime) / 60) & vbCrLf 'minuts
+            String.Format(", {0:F2}", travelTime(startTime) / 60) & vbCrLf 'minutes
             tmp = tmp.AddMinutes(1)
         Next
         Application.DoEvents()
@@ -728,8 +728,8 @@ Public Class frmMain
         i = FreeFile()
         FileOpen(i, Application.StartupPath & "\ttMatrix.bin", OpenMode.Binary, OpenAccess.Read)
         FileGet(i, staCount)
-        ' The matrix is read as 1440 columns.
-        ReDim gTTMatrix(staCount - 1, 1440 - 1)
+        ' The matrix is read as tiMax columns, as both algorithms write it.
+        ReDim gTTMatrix(staCount - 1, tiMax - 1)
         FileGet(i, gTTMatrix)
         FileClose(i)
     End Sub

@@ -18,7 +18,7 @@ Module globalDefines
     ''' The one unZip instance shared by the program, so DetList and the zip settings are common to
     ''' every caller.
     ''' </summary>
-    Public unzip1 As New unZip()    'instance of the unZip class in clsUnZipNDN
+    Public unzip1 As New unZip()    'instance of the unZip class in unZip.vb
     Public gStationCount As New ArrayList()
 
 End Module
